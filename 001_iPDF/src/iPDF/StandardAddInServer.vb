@@ -23,6 +23,26 @@ Public Class StandardAddInServer
 #Region "ApplicationAddInServer Members"
 
     ''' <summary>
+    ''' The host calls this when it loads the add-in: it keeps the host's Application, creates the
+    ''' "PDF erstellen" button and puts it on the ribbons.
+    ''' </summary>
+    Public Sub Activate(ByVal addInSiteObject As Inventor.ApplicationAddInSite, ByVal firstTime As Boolean) Implements Inventor.ApplicationAddInServer.Activate
+        Try
+            General.oApp = addInSiteObject.Application
+            m_ClientID = AddInGuid(Me.GetType)
+            UIManager = General.oApp.UserInterfaceManager
+            oUInterEvents = UIManager.UserInterfaceEvents
+            oAppEvents = General.oApp.ApplicationEvents
+
+            m_buttonDef = General.oApp.CommandManager.ControlDefinitions.AddButtonDefinition("PDF erstellen", "id_buttonPDF", CommandTypesEnum.kQueryOnlyCmdType, m_ClientID, "PDF erstellen", "PDF erstellen", My.Resources.Resources.pdf, My.Resources.Resources.pdf)
+
+            CreateOrUpdateRibbonUserInterface()
+        Catch ex As Exception
+            MySetting.ErrLog(ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Returns Nothing, so the add-in offers no automation object to other clients.
     ''' </summary>
     Public ReadOnly Property Automation() As Object Implements Inventor.ApplicationAddInServer.Automation
