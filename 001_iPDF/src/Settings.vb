@@ -231,7 +231,7 @@ Public Class innerSETTINGS
     End Function
     Public Function GetPathfromString(ByVal FullName As String, ByVal Path As Boolean) As String
         On Error Resume Next
-        Dim tmpPath() As String = Split(FullName, "\")
+        Dim tmpPath() As String = Split(FullName.Replace("/", "\"), "\")
 
         Dim Name As String = tmpPath(UBound(tmpPath))
 

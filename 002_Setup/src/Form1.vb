@@ -38,7 +38,7 @@ Public Class Form1
         End If
     End Sub
     ''' <summary>
-    ''' Splits on "\". With Path True, the last segment is dropped ("C:\a\b\Setup.exe" gives
+    ''' Splits on "\" and "/". With Path True, the last segment is dropped ("C:\a\b\Setup.exe" gives
     ''' "C:\a\b"); with False, only the last segment is returned ("Setup.exe").
     ''' </summary>
     Public Function GetPathfromString(ByVal FullName As String, ByVal Path As Boolean) As String
@@ -46,7 +46,7 @@ Public Class Form1
         Dim nome_progetto As String
 
         Dim arrayPath As String()
-        arrayPath = Split(FullName, "\")
+        arrayPath = Split(FullName.Replace("/", "\"), "\")
         nome_progetto = arrayPath(UBound(arrayPath))
         ReDim Preserve arrayPath(UBound(arrayPath) - 1)
         If Path = True Then
