@@ -1,19 +1,25 @@
 Imports Inventor
+Imports iPDF
 Imports iPDF.iPDF
 
 Public Class AddInTests
+    Private ReadOnly m_app As New Inventor.Application
+    Private ReadOnly m_addIn As New StandardAddInServer
+
+    Private Sub Activate()
+        m_addIn.Activate(New ApplicationAddInSite With {.Application = m_app}, True)
+    End Sub
+
     <Fact>
     Public Sub ActivatePutsThePdfButtonOnEveryRibbonOnce()
-        Dim app As New Inventor.Application
         ' Another NORVIBEX add-in's tab: the panel joins it, found by its display name.
-        app.UserInterfaceManager.Ribbons.Item("Drawing").RibbonTabs.Add("Norvibex", "id_otherTab", "other")
-        Dim addIn As New StandardAddInServer
-        addIn.Activate(New ApplicationAddInSite With {.Application = app}, True)
+        m_app.UserInterfaceManager.Ribbons.Item("Drawing").RibbonTabs.Add("Norvibex", "id_otherTab", "other")
+        Activate()
 
-        addIn.CreateOrUpdateRibbonUserInterface()
+        m_addIn.CreateOrUpdateRibbonUserInterface()
 
         For Each name As String In {"Assembly", "Part", "Drawing", "ZeroDoc"}
-            Dim tab As RibbonTab = Assert.Single(app.UserInterfaceManager.Ribbons.Item(name).RibbonTabs)
+            Dim tab As RibbonTab = Assert.Single(m_app.UserInterfaceManager.Ribbons.Item(name).RibbonTabs)
             Assert.Equal("norvibex", tab.DisplayName.ToLower())
             Assert.NotEmpty(tab.RibbonPanels)
             Assert.All(tab.RibbonPanels, Sub(panel)
@@ -21,5 +27,16 @@ Public Class AddInTests
                                              Assert.Equal("PDF erstellen", panel.CommandControls(0).ControlDefinition.DisplayName)
                                          End Sub)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub ClickWithoutLicenceFilesOpensNoWindow()
+        Activate()
+        General.frm = Nothing
+
+        m_app.UserInterfaceManager.Ribbons.Item("ZeroDoc").RibbonTabs(0).RibbonPanels(0).CommandControls(0).ControlDefinition.Execute()
+
+        Assert.Null(General.frm)
+        Assert.DoesNotContain(System.Windows.Forms.Application.OpenForms.Cast(Of Form)(), Function(f) TypeOf f Is MainForm)
     End Sub
 End Class
