@@ -1,4 +1,5 @@
 Imports Inventor
+Imports Microsoft.Win32
 Imports iPDF
 Imports iPDF.iPDF
 
@@ -38,5 +39,27 @@ Public Class AddInTests
 
         Assert.Null(General.frm)
         Assert.DoesNotContain(System.Windows.Forms.Application.OpenForms.Cast(Of Form)(), Function(f) TypeOf f Is MainForm)
+    End Sub
+
+    <Fact>
+    Public Sub RegisterWritesTheClassKeysAndUnregisterClearsThem()
+        Dim key As String = "CLSID\" & StandardAddInServer.AddInGuid(GetType(StandardAddInServer))
+        Assert.Equal("{019C579E-BE20-4992-AA8F-33D25DEBBF0C}", key.Substring(6))
+
+        StandardAddInServer.Register(GetType(StandardAddInServer))
+        Using ourKey As RegistryKey = Registry.ClassesRoot.OpenSubKey(key)
+            Assert.Equal("iPDF", ourKey.GetValue(Nothing))
+            Assert.Equal("Standard", ourKey.OpenSubKey("Settings").GetValue("AddInType"))
+            Assert.Equal("iPDF", ourKey.OpenSubKey("Description").GetValue(Nothing))
+            Assert.NotNull(ourKey.OpenSubKey("Implemented Categories\{E357129A-DB40-11D2-B783-0060B0F159EF}"))
+        End Using
+
+        StandardAddInServer.Unregister(GetType(StandardAddInServer))
+        Using ourKey As RegistryKey = Registry.ClassesRoot.OpenSubKey(key)
+            Assert.Equal("", ourKey.GetValue(Nothing))
+            Assert.Empty(ourKey.OpenSubKey("Implemented Categories").GetSubKeyNames())
+            Assert.Null(ourKey.OpenSubKey("Settings"))
+            Assert.Null(ourKey.OpenSubKey("Description"))
+        End Using
     End Sub
 End Class

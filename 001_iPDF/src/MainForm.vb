@@ -51,9 +51,9 @@ Public Class MainForm
             blchkover = False
         End Try
         Try
-            blchkUpdate = MySetting.GetvalueFrom("SETTINGS", "DeferUpdates")
+            DeferUpdates = MySetting.GetvalueFrom("SETTINGS", "DeferUpdates")
         Catch ex As Exception
-            blchkUpdate = False
+            DeferUpdates = False
         End Try
 
         Try
@@ -149,6 +149,7 @@ Public Class MainForm
         ButtonX1.Text = "Abbrechen"
         Dim subitem As DevComponents.DotNetBar.CrumbBarItem
         Dim subdir As String
+        item.SubItems.Clear()
         For Each subdir In subdirs
             subitem = New Global.DevComponents.DotNetBar.CrumbBarItem()
             subitem.Tag = subdir

@@ -3,8 +3,10 @@ Public Class frmopt
                                    ByVal e As System.EventArgs) _
                                    Handles MyBase.Load
         ''Einstellungen siehe Module General'
-        Me.chkUpdate.Checked = blchkUpdate
+        ' The box means "update on opening", the inverse of the stored DeferUpdates.
+        Me.chkUpdate.Checked = Not DeferUpdates
         Me.chkRec.Checked = blchkrec
+        Me.chkover.Checked = blchkover
         ' Setting Checked here raises the CheckedChanged handlers whenever the value differs from
         ' the designer default, so opening the dialog can save the setting again and rebuild the
         ' list.
