@@ -5,7 +5,7 @@ Imports INIFileInteropVB.INIFileInteropVB
 Public Class Form1
 
     Private Declare Function ReleaseCapture Lib "user32" () As Integer
-    Private Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As Object) As Integer
+    Private Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
     Const HTCAPTION As Short = 2
     Const WM_NCLBUTTONDOWN As Short = &HA1
     Const WM_SYSCOMMAND As Short = &H112
@@ -59,7 +59,8 @@ Public Class Form1
     End Function
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        FolderBrowserDialog1.RootFolder = Environment.SpecialFolder.ProgramFilesX86
+        ' Mono has no Program Files folder and its dialog fails on that empty root; there it keeps its default.
+        If Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86) <> "" Then FolderBrowserDialog1.RootFolder = Environment.SpecialFolder.ProgramFilesX86
         If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             TextBox1.Text = FolderBrowserDialog1.SelectedPath
         End If

@@ -6,7 +6,7 @@ int ReleaseCapture(void)
     return 0;
 }
 
-int SendMessageA(int hwnd, int msg, int wparam, void *lparam)
+int SendMessageA(int hwnd, int msg, int wparam, int lparam)
 {
     return 0;
 }
