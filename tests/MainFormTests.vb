@@ -33,8 +33,6 @@ Public Class MainFormTests
         Dim pem As String = Path.Combine(m_root, "iPDF.pem")
         File.WriteAllText(pem, "[SETTINGS]" & vbCrLf & String.Join(vbCrLf, settings) & vbCrLf)
         General.MySetting = New Settings(pem)
-        ' Each host process starts with these unset.
-        General.blIdw = False : General.bldwg = False : General.blboth = False : General.DeferUpdates = False
         m_app.DesignProjectManager.ActiveDesignProject.WorkspacePath = m_workspace
         Dim addIn As New StandardAddInServer
         addIn.Activate(New ApplicationAddInSite With {.Application = m_app}, True)
@@ -152,6 +150,27 @@ Public Class MainFormTests
 
         Assert.Equal("a.idw b.idw d.dwg", Listed(form))
         Assert.Equal({"True", "both", "False", "False"}, {"Rekursive", "FileType", "Overwrite", "DeferUpdates"}.Select(AddressOf Setting))
+    End Sub
+
+    <Fact>
+    Public Sub AFileTypeChosenInOneWindowStaysInTheNextOfTheSameSession()
+        Dim form As MainForm = Open("FileType=both")
+        Using options As New frmopt
+            options.Show()
+            options.RadioButton1.Checked = True
+        End Using
+        form.Close()
+
+        ' The host keeps the add-in loaded, so its next click opens a new window in this process.
+        General.frm = New MainForm
+        General.frm.Show()
+        m_form = General.frm
+        Using options As New frmopt
+            options.Show()
+        End Using
+
+        Assert.Equal("idw", Setting("FileType"))
+        Assert.Equal("a.idw", Listed(m_form))
     End Sub
 
     <Fact>

@@ -76,6 +76,7 @@ Public Class MainForm
         Catch ex As Exception
             CheckBoxX2.Checked = False
         End Try
+        blIdw = False : bldwg = False : blboth = False
         Try
             fileType = MySetting.GetvalueFrom("SETTINGS", "FileType")
 
