@@ -36,6 +36,11 @@ Public Class MainFormTests
         m_app.DesignProjectManager.ActiveDesignProject.WorkspacePath = m_workspace
         Dim addIn As New StandardAddInServer
         addIn.Activate(New ApplicationAddInSite With {.Application = m_app}, True)
+        Return OpenWindow()
+    End Function
+
+    ''' <summary>What the button's click does once the licence check passes.</summary>
+    Private Function OpenWindow() As MainForm
         General.frm = New MainForm
         General.frm.Show()
         m_form = General.frm
@@ -162,15 +167,13 @@ Public Class MainFormTests
         form.Close()
 
         ' The host keeps the add-in loaded, so its next click opens a new window in this process.
-        General.frm = New MainForm
-        General.frm.Show()
-        m_form = General.frm
+        form = OpenWindow()
         Using options As New frmopt
             options.Show()
         End Using
 
         Assert.Equal("idw", Setting("FileType"))
-        Assert.Equal("a.idw", Listed(m_form))
+        Assert.Equal("a.idw", Listed(form))
     End Sub
 
     <Fact>
