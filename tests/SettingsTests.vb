@@ -34,6 +34,18 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub AMissingSettingsFileIsCreatedWithASampleValueAndLeftFree()
+        Dim besideDll As String = GetType(Settings).Assembly.Location.Replace(".dll", ".pem")
+        Dim created As String = Path.Combine(m_root, "new.pem")
+        File.Delete(besideDll)
+
+        Dim besideDllSettings As New Settings(Nothing), createdSettings As New innerSETTINGS(created)
+
+        Assert.Contains("SampleKey=Samplevalue", File.ReadAllText(besideDll))
+        Assert.Contains("SampleKey=Samplevalue", File.ReadAllText(created))
+    End Sub
+
+    <Fact>
     Public Sub EnumerateSectionListsItsKeysAndValues()
         Dim keys() As String = Nothing
         Dim values() As String = Nothing

@@ -183,7 +183,7 @@ Public Class innerSETTINGS
     Public Sub New(ByVal iniPath As String)
         Path = iniPath
         If Not My.Computer.FileSystem.FileExists(Path) Then
-            System.IO.File.Create(Path)
+            System.IO.File.Create(Path).Close()
             Section = "SETTINGS"
             Key = "SampleKey"
             Value = "Samplevalue"
@@ -194,7 +194,7 @@ Public Class innerSETTINGS
     Public Sub New()
         Path = Reflection.Assembly.GetExecutingAssembly.Location.Replace(".dll", ".pem").Replace(".exe", ".pem")
         If Not My.Computer.FileSystem.FileExists(Path) Then
-            System.IO.File.Create(Path)
+            System.IO.File.Create(Path).Close()
             Section = "SETTINGS"
             Key = "SampleKey"
             Value = "Samplevalue"
