@@ -79,10 +79,13 @@ Public Class MainFormTests
         Dim form As MainForm = Open("FileType=idw")
         Dim sub1 As CrumbBarItem = form.CB1.SelectedItem.SubItems.First(Function(i) i.Text = "sub1")
 
+        form.lv1.Columns(0).Width = 500
         form.CB1.SelectedItem = sub1
 
         Assert.Equal("b.idw", Listed(form))
         Assert.Equal("oldversions", Assert.Single(sub1.SubItems).Text)
+        ' The window widens to the list's widened column.
+        Assert.Equal(540, form.Width)
     End Sub
 
     <Fact>
@@ -92,6 +95,9 @@ Public Class MainFormTests
         Dim deferred As New List(Of Object)
         AddHandler m_app.ApplicationEvents.OnOpenDocument, Sub(doc As _Document, name As String, timing As EventTimingEnum, context As NameValueMap, ByRef code As HandlingCodeEnum) deferred.Add(context("DeferUpdates"))
         Dim form As MainForm = Open("FileType=both", "Overwrite=False", "DeferUpdates=True")
+        ' Windows lists an upper-case extension too; Mono's search does not, so it is added as addToList would.
+        File.WriteAllText(Path.Combine(m_workspace, "G.IDW"), "drawing g")
+        form.lv1.Items.Add(New ListViewItem("G.IDW") With {.Tag = Path.Combine(m_workspace, "G.IDW"), .Checked = True})
 
         form.ButtonX2.PerformClick()
 
@@ -99,9 +105,10 @@ Public Class MainFormTests
         Assert.StartsWith("%PDF-", File.ReadAllText(Path.Combine(m_workspace, "a_idw_.pdf")))
         Assert.Contains("a.idw", File.ReadAllText(Path.Combine(m_workspace, "a_idw_.pdf")))
         Assert.Contains("d.dwg", File.ReadAllText(Path.Combine(m_workspace, "d.pdf")))
+        Assert.Contains("G.IDW", File.ReadAllText(Path.Combine(m_workspace, "G.pdf")))
         Assert.False(File.Exists(Path.Combine(m_workspace, "f.pdf")))
         Assert.Equal(Drawing.Color.Red, form.lv1.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "f.idw").ForeColor)
-        Assert.Equal(New Object() {True, True}, deferred)
+        Assert.Equal(New Object() {True, True, True}, deferred)
         Assert.Equal("Stapel verarbeitet", form.Label3.Text)
         Assert.Equal("Beenden", form.ButtonX1.Text)
     End Sub

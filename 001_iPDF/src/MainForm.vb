@@ -224,7 +224,7 @@ Public Class MainForm
 
             End If
             'Fenster UI aktualisierieren
-            lv1.Width = CInt((lv1.Columns.Item(0).Width = lv1.Width))
+            lv1.Width = lv1.Columns.Item(0).Width
             Me.Width = lv1.Width + 40
             CB1.Width = lv1.Width
         Catch ex As Exception
@@ -253,7 +253,7 @@ Public Class MainForm
                     If System.IO.File.Exists(startfile) Then
                         ' Example: "C:\W\A\part.idw" becomes "C:\W\A\part.pdf", written next to
                         ' the drawing.
-                        Dim destfile As String = startfile.Replace(".idw", ".pdf").Replace(".dwg", ".pdf")
+                        Dim destfile As String = System.IO.Path.ChangeExtension(startfile, ".pdf")
                         ' With a target folder only the file name is kept, e.g. "D:\PDF\part.pdf",
                         ' so same-named drawings from different subfolders get the same target
                         ' path.
