@@ -96,7 +96,7 @@ Public Class MainForm
             End If
 
         Catch ex As Exception
-            blchkUpdate = False
+            fileType = ""
         End Try
         TextBoxX1.ReadOnly = True
         If m_FolderPath = "" Then
@@ -246,6 +246,7 @@ Public Class MainForm
             oApp.SilentOperation = True
             Me.PB1.Visible = True
             Me.PB1.Maximum = lv1.Items.Count
+            Me.PB1.Value = 0
             For Each item As ListViewItem In lv1.Items
                 SetProgress(1)
                 If item.Checked Then
@@ -329,6 +330,7 @@ Public Class MainForm
         frmopt.TopMost = True
         frmopt.Location = pt
         frmopt.ShowDialog()
+        frmopt.Dispose()
         frm.TopMost = True
     End Sub
 

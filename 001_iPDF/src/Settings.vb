@@ -117,7 +117,7 @@ Public Class Settings
             ReDim Values(SectionC.Count - 1)
             For i As Integer = 0 To SectionC.Count - 1
                 Values(i) = SectionC.Item(i).Substring(SectionC.Item(i).IndexOf("=") + 1)
-                Keys(i) = SectionC.Item(i).Substring(0, SectionC.Item(i).IndexOf("="))
+                Keys(i) = SectionC.Item(i).Split("="c)(0)
 
             Next
         End If
@@ -383,7 +383,7 @@ Public Class innerSETTINGS
             Dim iAnswer As Integer
             Dim lSize As Integer
             Dim sReturnString As _
-            New System.Text.StringBuilder(255)
+            New System.Text.StringBuilder(32767)
 
             lSize = sReturnString.Capacity
             iAnswer = GetPrivateProfileString(m_sSection, _

@@ -57,6 +57,7 @@ Module modPDF
 
         Catch
             'Fehlerbehandlung
+            If Not odoc Is Nothing Then odoc.Close(True)
             Return False
 
 
