@@ -112,6 +112,7 @@ Public Class Form1
             Me.Close()
             Exit Sub
         End If
+        Button1.Enabled = False
         RichTextBox1.Visible = False
         TextBox1.Visible = False
         CheckBox1.Visible = False
@@ -217,6 +218,7 @@ Public Class Form1
         Catch ex As Exception
             Meldung("Installation nicht erfolgreich" & vbNewLine & ex.Message)
         End Try
+        Button1.Enabled = True
     End Sub
     Public Sub Meldung(ByVal text As String)
         Label1.Text = text
