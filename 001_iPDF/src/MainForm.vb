@@ -11,7 +11,7 @@ Public Class MainForm
         InitializeComponent()
 
         ' If reading the workspace path throws, WorkDir stays Nothing, Directory.Exists returns
-        ' False and the empty m_FolderPath makes Form2_Load close the form.
+        ' False and the empty m_FolderPath makes MainForm_Load close the form.
         Dim WorkDir As String = Nothing
         Try
             WorkDir = oApp.DesignProjectManager.ActiveDesignProject.WorkspacePath
@@ -35,7 +35,7 @@ Public Class MainForm
     Public Sub SetProgress(ByVal value As Integer)
         Try
             PB1.Value += value
-        Catch exe As Exception
+        Catch ex As Exception
 
         End Try
     End Sub
@@ -44,7 +44,7 @@ Public Class MainForm
     ''' Each setting is read in its own Try, so a missing or unconvertible value falls back to its
     ''' default without affecting the others.
     ''' </summary>
-    Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             blchkover = MySetting.GetvalueFrom("SETTINGS", "Overwrite")
         Catch ex As Exception
@@ -232,7 +232,7 @@ Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ButtonX1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonX1.Click
+    Private Sub ButtonX1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonX1.Click
         Me.Close()
     End Sub
 
@@ -289,7 +289,7 @@ Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' The setting is written on every change, including when Form2_Load sets the box from the
+    ''' The setting is written on every change, including when MainForm_Load sets the box from the
     ''' stored value.
     ''' </summary>
     Private Sub CheckBoxX2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxX2.CheckedChanged
