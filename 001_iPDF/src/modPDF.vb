@@ -29,7 +29,7 @@ Module modPDF
                 'Vorgaben für die Übersetzungs-Einstellungen gefüllt
                 map.Value("All_Color_AS_Black") = 0
                 ' Das Inventor-Dokument soll Blattweise ausgeben werden
-                map.Value("Sheet_Range") = CType(14082, Inventor.PrintRangeEnum)
+                map.Value("Sheet_Range") = Inventor.PrintRangeEnum.kPrintAllSheets
             End If
 
             If System.IO.File.Exists(savename) Then
