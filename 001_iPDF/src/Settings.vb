@@ -1,7 +1,6 @@
 Option Strict On
 Option Explicit On
 
-Imports iPDF.innerSETTINGS
 Imports System.Collections.Specialized
 Imports System.IO
 Imports System.Runtime.InteropServices
@@ -32,7 +31,7 @@ Public Class Settings
         End If
     End Sub
 
-    Public Function IssWriteProtection(ByVal sFile As String) As Boolean
+    Public Function IsWriteProtected(ByVal sFile As String) As Boolean
         If Not (File.Exists(sFile)) Then
             Return True
         End If
@@ -237,13 +236,9 @@ Public Class innerSETTINGS
 
         ReDim Preserve tmpPath(UBound(tmpPath) - 1)
         If Path Then
-            Dim str As String = Join(tmpPath, "\")
-
-            Return str
+            Return Join(tmpPath, "\")
         Else
-            Dim str As String = Name
-
-            Return str
+            Return Name
         End If
     End Function
 
