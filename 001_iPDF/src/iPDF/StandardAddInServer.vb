@@ -216,7 +216,6 @@ Public Class StandardAddInServer
         Try
             ourKey = clsid.CreateSubKey("CLSID\" + AddInGuid(t))
             ourKey.SetValue(Nothing, "iPDF")
-            ' The existing comment marks this category key as the standard add-in category.
             ourSubKey = ourKey.CreateSubKey("Implemented Categories\{E357129A-DB40-11D2-B783-0060B0F159EF}")
             'Standard Add-In
             ourSubKey.Close()
