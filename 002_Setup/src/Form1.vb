@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports INIFileInteropVB.INIFileInteropVB
 
 Public Class Form1
 
@@ -43,18 +42,16 @@ Public Class Form1
     ''' </summary>
     Public Function GetPathfromString(ByVal FullName As String, ByVal Path As Boolean) As String
         On Error Resume Next
-        Dim nome_progetto As String
+        Dim fileName As String
 
         Dim arrayPath As String()
         arrayPath = Split(FullName.Replace("/", "\"), "\")
-        nome_progetto = arrayPath(UBound(arrayPath))
+        fileName = arrayPath(UBound(arrayPath))
         ReDim Preserve arrayPath(UBound(arrayPath) - 1)
         If Path = True Then
-            Dim custom_path As String
-            custom_path = Join(arrayPath, "\")
-            GetPathfromString = custom_path
+            GetPathfromString = Join(arrayPath, "\")
         Else
-            GetPathfromString = nome_progetto
+            GetPathfromString = fileName
         End If
     End Function
 
@@ -144,9 +141,7 @@ Public Class Form1
             ProgressBar1.Value = 1
             Dim installpath, source As String
             'install path
-            Dim installdir As String
-            installdir = TextBox1.Text
-            installpath = installdir
+            installpath = TextBox1.Text
             If Not (Directory.Exists(installpath)) Then
                 System.IO.Directory.CreateDirectory(installpath)
             End If
